@@ -277,6 +277,30 @@ Public Class frmPrisavik
     End If
   End Sub
 
+  ''' <summary>
+  ''' Pressing a button shows its pressed frame; pressing stop also stops the countdown, so the
+  ''' popup stays until it is closed. Anywhere else but the link starts dragging the form.
+  ''' </summary>
+  Protected Sub frmPrisavik_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    If _bMouseOverClose Then
+      _bMouseDownClose = True
+    ElseIf _bMouseOverBefore Then
+      _bMouseDownBefore = True
+    ElseIf _bMouseOverNext Then
+      _bMouseDownNext = True
+    ElseIf _bMouseOverStop Then
+      _bMouseDownStop = True
+      tmrReadShow.Stop()
+    Else
+      If Not _bMouseOverAH Then
+        _bFormDragging = True
+        _oPointClicked = New Point(e.X, e.Y)
+      End If
+      Exit Sub
+    End If
+    Me.Refresh()
+  End Sub
+
   Private Sub frmPrisavik_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
     If g_bShowPicture Then
       frmAH.Opacity = 1
@@ -423,6 +447,38 @@ Public Class frmPrisavik
 
     oGraphic.DrawImage(_oBitmapNextButton, oDestRect, _
     oSrcRect, GraphicsUnit.Pixel)
+  End Sub
+
+  ''' <summary>
+  ''' The Set*Bitmap subs take a button's strip with oTransparentColor made transparent. Close,
+  ''' previous and next hold three frames side by side; stop holds square frames.
+  ''' </summary>
+  Public Sub SetCloseBitmap(ByVal oBitmap As Bitmap, ByVal oTransparentColor As Color, ByVal oLocation As Point)
+    _oBitmapCloseButton = oBitmap
+    _oBitmapCloseButton.MakeTransparent(oTransparentColor)
+    _oPointCloseButtonLocation = oLocation
+    _oSizeCloseButtonSize = New Size(oBitmap.Width \ 3, oBitmap.Height)
+  End Sub
+
+  Public Sub SetStopBitmap(ByVal oBitmap As Bitmap, ByVal oTransparentColor As Color, ByVal oLocation As Point)
+    _oBitmapStopButton = oBitmap
+    _oBitmapStopButton.MakeTransparent(oTransparentColor)
+    _oPointStopButtonLocation = oLocation
+    _oSizeStopButtonSize = New Size(oBitmap.Height, oBitmap.Height)
+  End Sub
+
+  Public Sub SetBeforeBitmap(ByVal oBitmap As Bitmap, ByVal oTransparentColor As Color, ByVal oLocation As Point)
+    _oBitmapBeforeButton = oBitmap
+    _oBitmapBeforeButton.MakeTransparent(oTransparentColor)
+    _oPointBeforeButtonLocation = oLocation
+    _oSizeBeforeButtonSize = New Size(oBitmap.Width \ 3, oBitmap.Height)
+  End Sub
+
+  Public Sub SetNextBitmap(ByVal oBitmap As Bitmap, ByVal oTransparentColor As Color, ByVal oLocation As Point)
+    _oBitmapNextButton = oBitmap
+    _oBitmapNextButton.MakeTransparent(oTransparentColor)
+    _oPointNextButtonLocation = oLocation
+    _oSizeNextButtonSize = New Size(oBitmap.Width \ 3, oBitmap.Height)
   End Sub
 
   ''' <summary>
@@ -857,6 +913,60 @@ Public Class frmPrisavik
     nCaptionFlag = nCaptionFlag + _sizAHSize.Height
 
     Return nCaptionFlag
+  End Function
+
+  ''' <summary>
+  ''' Draws the text on _oGraphForm laid out as GetImageHeight measures it, then the author link
+  ''' at the bottom, where MouseMove and MouseUp look for it.
+  ''' </summary>
+  Public Sub SetImageText(ByVal sMessage As String, ByVal nWidth As Integer, ByVal nHeight As Integer)
+    Dim sMessagePartSeperator() As String = {"£££"}
+    Dim nMessageCount As Integer = sMessage.Split(sMessagePartSeperator, StringSplitOptions.RemoveEmptyEntries).GetUpperBound(0)
+    Dim oBrush As New SolidBrush(g_oFontColor)
+    Dim oAHFont As New Font("Tahoma", 8, FontStyle.Bold Or FontStyle.Underline)
+    Dim nTop As Integer = 23
+    Dim nFlag As Integer
+    Dim i As Integer
+
+    If Not g_bShowLastMessage Then
+      nFlag = sMessage.IndexOf("###")
+      If nFlag > Nothing Then
+        nTop = DrawTextPart(sMessage.Substring(Nothing, nFlag).Replace("£££", ""), oBrush, nWidth, nTop) + 7
+      Else
+        nFlag = -3
+      End If
+      nTop = DrawTextPart(sMessage.Substring(nFlag + 3).Replace("£££", ""), oBrush, nWidth, nTop) + 7
+    Else
+      For i = 0 To nMessageCount
+        sMessage = g_sLastMessage(i)
+        nFlag = sMessage.IndexOf("###")
+        If nFlag > Nothing Then
+          If sMessage.Substring(0, nFlag).Trim.Length > Nothing Then
+            nTop = DrawTextPart(sMessage.Substring(0, nFlag), oBrush, nWidth, nTop) + 7
+          End If
+        Else
+          nFlag = -3
+        End If
+        nTop = DrawTextPart(sMessage.Substring(nFlag + 3).Replace("£££", ""), oBrush, nWidth, nTop) + 17 + 23
+        If nMessageCount = i Then
+          nTop = nTop - 23 - 17 + 7
+        End If
+      Next
+    End If
+
+    _sizAHSize = _oGraphForm.MeasureString("Calletro Hulûsi", oAHFont, nWidth, g_oStringFormat)
+    _oPointAHLocation = New Point(6, nTop)
+    _oGraphForm.DrawString("Calletro Hulûsi", oAHFont, oBrush, New RectangleF(_oPointAHLocation, _sizAHSize), g_oStringFormat)
+  End Sub
+
+  ''' <summary>
+  ''' Draws one part, trimmed and wrapped at nWidth as GetImageHeight measures it, at nTop and
+  ''' returns the top of what follows.
+  ''' </summary>
+  Private Function DrawTextPart(ByVal sText As String, ByVal oBrush As Brush, ByVal nWidth As Integer, ByVal nTop As Integer) As Integer
+    Dim oSize As SizeF = _oGraphForm.MeasureString(sText.Trim, g_oFont, nWidth, g_oStringFormat)
+    _oGraphForm.DrawString(sText.Trim, g_oFont, oBrush, New RectangleF(6, nTop, nWidth, oSize.Height), g_oStringFormat)
+    Return nTop + oSize.Height
   End Function
 
   ''' <summary>
