@@ -25,6 +25,22 @@ Partial Class frmAH
         Me.cmsAH = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.mnuOrder = New System.Windows.Forms.ToolStripComboBox()
         Me.mnuExit = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuMessageType = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuTypeY = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuTypeD = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuOrderType = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuInTurn = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuRandom = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuShowPicture = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuSystemBaloon = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuLastMessage = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuBackColor = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuFont = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuFontColor = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuOpacity = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuShine = New System.Windows.Forms.ToolStripComboBox()
+        Me.mnuStop = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuStartUp = New System.Windows.Forms.ToolStripMenuItem()
         Me.cmsAH.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -39,7 +55,7 @@ Partial Class frmAH
         '
         'cmsAH
         '
-        Me.cmsAH.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuOrder, Me.mnuExit})
+        Me.cmsAH.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuOrder, Me.mnuMessageType, Me.mnuOrderType, Me.mnuShowPicture, Me.mnuSystemBaloon, Me.mnuLastMessage, Me.mnuBackColor, Me.mnuFont, Me.mnuFontColor, Me.mnuOpacity, Me.mnuStop, Me.mnuStartUp, Me.mnuExit})
         Me.cmsAH.Name = "cmsAH"
         '
         'mnuOrder
@@ -52,6 +68,93 @@ Partial Class frmAH
         '
         Me.mnuExit.Name = "mnuExit"
         Me.mnuExit.Text = "Çıkış"
+        '
+        'mnuMessageType
+        '
+        Me.mnuMessageType.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuTypeY, Me.mnuTypeD})
+        Me.mnuMessageType.Name = "mnuMessageType"
+        Me.mnuMessageType.Text = "Mesaj Tipi"
+        '
+        'mnuTypeY
+        '
+        Me.mnuTypeY.Name = "mnuTypeY"
+        Me.mnuTypeY.Text = "Y"
+        '
+        'mnuTypeD
+        '
+        Me.mnuTypeD.Name = "mnuTypeD"
+        Me.mnuTypeD.Text = "D"
+        '
+        'mnuOrderType
+        '
+        Me.mnuOrderType.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuInTurn, Me.mnuRandom})
+        Me.mnuOrderType.Name = "mnuOrderType"
+        Me.mnuOrderType.Text = "Sıralama"
+        '
+        'mnuInTurn
+        '
+        Me.mnuInTurn.Name = "mnuInTurn"
+        Me.mnuInTurn.Text = "Sırayla"
+        '
+        'mnuRandom
+        '
+        Me.mnuRandom.Name = "mnuRandom"
+        Me.mnuRandom.Text = "En Az Okunanlardan Rastgele"
+        '
+        'mnuShowPicture
+        '
+        Me.mnuShowPicture.CheckOnClick = True
+        Me.mnuShowPicture.Name = "mnuShowPicture"
+        Me.mnuShowPicture.Text = "Resmi Göster"
+        '
+        'mnuSystemBaloon
+        '
+        Me.mnuSystemBaloon.CheckOnClick = True
+        Me.mnuSystemBaloon.Name = "mnuSystemBaloon"
+        Me.mnuSystemBaloon.Text = "Sistem Balonunda Göster"
+        '
+        'mnuLastMessage
+        '
+        Me.mnuLastMessage.Name = "mnuLastMessage"
+        Me.mnuLastMessage.Text = "Son Mesajlar"
+        '
+        'mnuBackColor
+        '
+        Me.mnuBackColor.Name = "mnuBackColor"
+        Me.mnuBackColor.Text = "Arka Plan Rengi..."
+        '
+        'mnuFont
+        '
+        Me.mnuFont.Name = "mnuFont"
+        Me.mnuFont.Text = "Yazı Tipi..."
+        '
+        'mnuFontColor
+        '
+        Me.mnuFontColor.Name = "mnuFontColor"
+        Me.mnuFontColor.Text = "Yazı Rengi..."
+        '
+        'mnuOpacity
+        '
+        Me.mnuOpacity.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuShine})
+        Me.mnuOpacity.Name = "mnuOpacity"
+        Me.mnuOpacity.Text = "Saydamlık"
+        '
+        'mnuShine
+        '
+        Me.mnuShine.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.mnuShine.Name = "mnuShine"
+        '
+        'mnuStop
+        '
+        Me.mnuStop.CheckOnClick = True
+        Me.mnuStop.Name = "mnuStop"
+        Me.mnuStop.Text = "Durdur"
+        '
+        'mnuStartUp
+        '
+        Me.mnuStartUp.CheckOnClick = True
+        Me.mnuStartUp.Name = "mnuStartUp"
+        Me.mnuStartUp.Text = "Windows ile Başlat"
         '
         'frmAH
         '
@@ -74,4 +177,20 @@ Partial Class frmAH
     Friend WithEvents cmsAH As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents mnuOrder As System.Windows.Forms.ToolStripComboBox
     Friend WithEvents mnuExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMessageType As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTypeY As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTypeD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuOrderType As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInTurn As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRandom As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuShowPicture As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSystemBaloon As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuLastMessage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBackColor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFont As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFontColor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuOpacity As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuShine As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents mnuStop As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuStartUp As System.Windows.Forms.ToolStripMenuItem
 End Class
