@@ -2,17 +2,14 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Runs the program's own code for the tests: on one thread, since the default forms (My.Forms)
-''' belong to the thread that made them, with a fresh copy of message.ah and a registry of its own.
+''' belong to the thread that made them, with a fresh copy of message.ah and an empty registry
+''' (test.runsettings gives the tests a home, and so a registry, of their own).
 ''' </summary>
 Friend Module Program
     Private ReadOnly _oQueue As New System.Collections.Concurrent.BlockingCollection(Of Action)
     Private _sDataPath As String
 
     Sub New()
-        ' Mono keeps the registry under $HOME, so the tests' registry is a folder of their own.
-        Environment.SetEnvironmentVariable("HOME", IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "prisavik-tests-" & Guid.NewGuid.ToString("N"))).FullName)
-        ' The version server's stand-in, where the program's http_proxy points.
-        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:8093")
         Dim oThread As New Threading.Thread(Sub()
                                                 For Each oAction As Action In _oQueue.GetConsumingEnumerable()
                                                     oAction()
@@ -39,6 +36,7 @@ Friend Module Program
                             End Try
                             Global.BrinoRex.My.MyProject.Forms.frmPrisavik = Nothing
                             Global.BrinoRex.My.MyProject.Forms.frmAH = Nothing
+                            IO.File.Delete(_sDataPath)
                             oDone.Set()
                         End Sub)
             oDone.Wait()
