@@ -164,7 +164,6 @@ Partial Class frmAH
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.Name = "frmAH"
         Me.Opacity = 0.0R
-        Me.ShowIcon = False
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.TopMost = True

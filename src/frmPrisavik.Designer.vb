@@ -48,7 +48,6 @@ Partial Class frmPrisavik
         Me.Controls.Add(Me.cmdManuple)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.Name = "frmPrisavik"
-        Me.ShowIcon = False
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.TopMost = True

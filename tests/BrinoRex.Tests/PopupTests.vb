@@ -28,6 +28,7 @@ Public Class PopupTests
                 Assert.EndsWith("£££", g_sMessage)
                 Assert.Equal(Screen.PrimaryScreen.WorkingArea.Width - 1, Popup().Right)
                 Assert.Equal(Screen.PrimaryScreen.WorkingArea.Height, Popup().Bottom)
+                Assert.Equal(Popup()._oBMPForm.Size, Popup().ClientSize)
                 Assert.Equal(1L, Scalar("select MessageVisible from tbl_Message where MessageID = 1"))
                 Assert.Equal("1", Param("MessageIDY"))
                 Assert.Equal(0, oMain.mnuOrder.SelectedIndex)
