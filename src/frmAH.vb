@@ -55,9 +55,10 @@ Public Class frmAH
   End Sub
 
   Private Sub tmrOpenMessage_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrOpenMessage.Tick
-    ' The popup starts the timer again when it closes.
+    ' The popup starts the timer again when it closes, so a popup still open (after previous or
+    ' next) is left to its reader.
     tmrOpenMessage.Stop()
-    If Not g_bStop Then
+    If Not g_bStop And Not frmPrisavik.Visible Then
       GetMessage(0)
       ShowOpenPictureAndText()
     End If

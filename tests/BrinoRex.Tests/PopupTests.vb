@@ -72,6 +72,10 @@ Public Class PopupTests
                 Mouse(Popup(), "MouseUp", Point.Empty)
                 Assert.StartsWith("100 - ", g_sMessage)
                 Assert.Equal(99, oMain.mnuOrder.SelectedIndex)
+                ' The popup's closing started the timer; its tick leaves the open popup alone.
+                oMain.tmrOpenMessage.Interval = 1
+                Assert.True(WaitFor(Function() Not oMain.tmrOpenMessage.Enabled))
+                Assert.StartsWith("100 - ", g_sMessage)
             End Sub)
     End Sub
 
