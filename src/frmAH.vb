@@ -231,6 +231,14 @@ Public Class frmAH
     SetParam("Shine", g_nShine)
   End Sub
 
+  ''' <summary>
+  ''' A list left dropped down (by Escape) closes with its menu.
+  ''' </summary>
+  Private Sub cmsAH_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmsAH.Closed, mnuOpacity.DropDownClosed
+    mnuOrder.DroppedDown = False
+    mnuShine.DroppedDown = False
+  End Sub
+
   Private Sub mnuStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuStop.Click
     g_bStop = mnuStop.Checked
     SetParam("Stop", g_bStop)

@@ -19,6 +19,26 @@ Public Class MenuTests
     End Sub
 
     <Fact>
+    Public Sub ListsLeftDroppedDownCloseWithTheirMenu()
+        Run(Sub()
+                Dim oMain As frmAH = Start()
+                oMain.cmsAH.Show(New Point(600, 100))
+                oMain.mnuOrder.DroppedDown = True
+                Assert.True(oMain.mnuOrder.DroppedDown)
+                oMain.cmsAH.Close(ToolStripDropDownCloseReason.Keyboard)
+                Assert.False(oMain.mnuOrder.DroppedDown)
+
+                oMain.cmsAH.Show(New Point(600, 100))
+                oMain.mnuOpacity.ShowDropDown()
+                oMain.mnuShine.DroppedDown = True
+                Assert.True(oMain.mnuShine.DroppedDown)
+                oMain.mnuOpacity.DropDown.Close(ToolStripDropDownCloseReason.Keyboard)
+                Assert.False(oMain.mnuShine.DroppedDown)
+                oMain.cmsAH.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TypeRefillsTheListAndReadingGoesOnAtItsPosition()
         Run(Sub()
                 Dim oMain As frmAH = Start()
