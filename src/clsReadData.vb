@@ -77,9 +77,9 @@ Public Class clsReadData
                     ' Takes the 7 least-viewed rows, tie-broken by the last 8 characters of
                     ' MessageTurkish (Mid from len-7).
                     strSQL = "select top 7 * from tbl_Message Where MessageType=? order by MessageVisible ASC, Mid(MessageTurkish,len(MessageTurkish)-7) ASC"
-                    ' Rand(1, 6) picks row index 1..6, so the first of the 7 rows is never picked.
-                    ' If fewer rows come back, Rows(nMod) throws and the Catch path runs.
-                    nMod = Rand(1, 6)
+                    ' Rand(0, 6) picks one of the 7 rows. If fewer rows come back, Rows(nMod) may
+                    ' throw and the Catch path runs.
+                    nMod = Rand(0, 6)
                 Else
                     If nMenuIndex = 0 Then
                         strSQL = "select top 1 * from tbl_Message Where MessageType=? order by  MessageID ASC"
@@ -159,12 +159,12 @@ Public Class clsReadData
                        "Sorun devam ederse lütfen menüden Hata Bildirim formuna girerek detaylı bildirim yapın.", MsgBoxStyle.Critical, "Yönetici Olarak Çalıştır")
                 End
             Else
-                ' Retries with nBeforeNext 0 up to five times in a row. This call returns the
-                ' placeholder either way.
+                ' Retries with nBeforeNext 0 up to five times in a row and returns the retry's
+                ' result, which is the placeholder once five retries in a row have failed.
                 If _nGetData < 5 Then
                     _nGetData = _nGetData + 1
                     GetData = "|                       |€ƒ€"
-                    GetData(0)
+                    GetData = GetData(0)
                 Else
                     _nGetData = 0
                     GetData = "|                       |€ƒ€"

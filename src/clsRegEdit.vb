@@ -90,6 +90,7 @@ Public Class clsRegEdit
         If Not subKey Is Nothing Then
             ' A missing value comes back as Nothing, which Trim turns into "".
             strValue = Trim(subKey.GetValue(sKey))
+            subKey.Close()
         End If
         Return strValue
     End Function
@@ -111,6 +112,7 @@ Public Class clsRegEdit
                 subKey.DeleteValue(sKey)
                 bDeleted = True
             End If
+            subKey.Close()
         End If
         Return bDeleted
     End Function

@@ -38,6 +38,7 @@ Public Class frmPrisavik
   Protected _bNextButtonClickEnabled As Boolean = True
   Protected _oPointAHLocation As Point
   Protected _sizAHSize As SizeF
+  Protected _sMessage As String
   Private m_nPos As Integer = 0
   Private m_nPosAdd As Integer = 0
 
@@ -227,6 +228,8 @@ Public Class frmPrisavik
       If Not _bMouseOverStop Then
         _bMouseOverStop = True
         _bMouseOverClose = False
+        _bMouseOverBefore = False
+        _bMouseOverNext = False
         _bMouseOverAH = False
         bRefresh = True
         Me.Cursor = Cursors.Hand
@@ -240,6 +243,8 @@ Public Class frmPrisavik
         _bMouseOverAH = True
         _bMouseOverClose = False
         _bMouseOverStop = False
+        _bMouseOverBefore = False
+        _bMouseOverNext = False
         bRefresh = True
         Me.Cursor = Cursors.Hand
       End If
@@ -521,6 +526,7 @@ Public Class frmPrisavik
     Else
       sMessage = g_sMessage
     End If
+    _sMessage = sMessage
     _nTextHeight = GetFitPictureAndText(sMessage, nWidth, nHeight)
     If _nTextHeight > Screen.PrimaryScreen.WorkingArea.Height + 15 Then
       MsgBox("Seçtiğiniz yazı boyutu ekran sınırlarını aşmaktadır.", MsgBoxStyle.Critical, "Yazı Boyutu")
@@ -529,18 +535,22 @@ Public Class frmPrisavik
     ' outline's right and bottom edges at nWidth and nHeight still fall inside the bitmap.
     Me.Width = nWidth + 1
     Me.Height = nHeight + 1
+    _oBMPForm.Dispose()
     _oBMPForm = New Bitmap(nWidth + 1, nHeight + 1)
     Dim oFormRect As Rectangle
     oFormRect = New Rectangle(1, 1, nWidth - 1, nHeight - 1)
 
     _oPathForm = GetRoundedRectPath(oFormRect, 11)
 
+    If _oGraphForm IsNot Nothing Then _oGraphForm.Dispose()
     _oGraphForm = Graphics.FromImage(_oBMPForm)
     _oGraphForm.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
     _oGraphForm.PixelOffsetMode = Drawing2D.PixelOffsetMode.HighQuality
     _oGraphForm.PageUnit = GraphicsUnit.Pixel
     _oGraphForm.DrawPath(Pens.Black, _oPathForm)
-    _oGraphForm.FillPath(New SolidBrush(Color.FromArgb(g_nRed, g_nGreen, g_nBlue)), _oPathForm)
+    Using oBrush As New SolidBrush(Color.FromArgb(g_nRed, g_nGreen, g_nBlue))
+      _oGraphForm.FillPath(oBrush, _oPathForm)
+    End Using
 
 
     ' Without a chosen font colour, backgrounds whose channels sum above 360 get black text and
@@ -606,7 +616,8 @@ Public Class frmPrisavik
 
   ''' <summary>
   ''' Grows nWidth and nHeight (ByRef) until the wrapped text fits or both reach the working area
-  ''' minus the picture's size, then trims them to the text. "###" ends a caption and "£££" ends a
+  ''' minus the picture's size, then trims them to the text, and returns the height measured before
+  ''' it is capped. "###" ends a caption and "£££" ends a
   ''' message part. IndexOf(...) &gt; Nothing compares with 0, so a marker at index 0 counts as
   ''' absent.
   ''' </summary>
@@ -627,10 +638,11 @@ Public Class frmPrisavik
     Dim nFlag As Integer
     Dim nMessagePartCount As Integer
     Dim nCaptionCount As Integer
+    Dim oGraphic As Graphics = Graphics.FromImage(_oBMPForm)
 
     fsPainter = FontStyle.Bold
     _oAHCaptionFont = New Font("Tahoma", 8, fsPainter)
-    _sizAHSize = _oScanBitmap.GetStringLengthInPixel(Graphics.FromImage(_oBMPForm), sCaption, _oAHCaptionFont)
+    _sizAHSize = _oScanBitmap.GetStringLengthInPixel(oGraphic, sCaption, _oAHCaptionFont)
 
     If Not g_bShowPicture Then
       nCalletroDortazaPictureHeight = 0
@@ -661,20 +673,20 @@ Public Class frmPrisavik
       End If
 
     ElseIf sMessage.IndexOf("£££") > Nothing Then
-      sMessage = sMessage.Trim.Substring(0, sMessage.Length - 3).Replace("£££", "").Replace("###", Chr(10) & Chr(10))
+      sMessage = sMessage.Trim.Substring(0, sMessage.Trim.Length - 3).Replace("£££", "").Replace("###", Chr(10) & Chr(10))
     Else
       sMessage = sMessage.Trim.Replace("£££", "").Replace("###", Chr(10) & Chr(10))
     End If
 
     _bLtr = False
 
-    _sizText = Graphics.FromImage(_oBMPForm).MeasureString(sMessage, g_oFont)
+    _sizText = oGraphic.MeasureString(sMessage, g_oFont)
     nPaintedTextHeight = _sizText.Height
     ' This is the average character width. Example: 600 px over 100 characters gives 6, so each
     ' step widens the box by 12 px.
     nPaintedTextWidth = CType(_sizText.Width / sMessage.Length, Single)
 
-    _sizText = Graphics.FromImage(_oBMPForm).MeasureString(sMessage, g_oFont, nWidth, g_oStringFormat)
+    _sizText = oGraphic.MeasureString(sMessage, g_oFont, nWidth, g_oStringFormat)
 
     ' Each pass widens the box by two average characters, heightens it by one unwrapped line, and
     ' re-measures the wrapped text at the new width.
@@ -694,7 +706,7 @@ Public Class frmPrisavik
         nWidth = Screen.PrimaryScreen.WorkingArea.Width - nCalletroDortazaPictureWidth + 1
       End If
 
-      _sizText = Graphics.FromImage(_oBMPForm).MeasureString(sMessage, g_oFont, nWidth, g_oStringFormat)
+      _sizText = oGraphic.MeasureString(sMessage, g_oFont, nWidth, g_oStringFormat)
 
       If (Screen.PrimaryScreen.WorkingArea.Height - nCalletroDortazaPictureHeight < nHeight) And (Screen.PrimaryScreen.WorkingArea.Width - nCalletroDortazaPictureWidth < nWidth) Then Exit Do
     Loop
@@ -717,12 +729,14 @@ Public Class frmPrisavik
     ' The final height comes from GetImageHeight on the unmodified message, replacing the estimate
     ' above, and is then capped again.
     nHeight = GetImageHeight(sTempMessage, nWidth, nHeight)
+    nCurrentTextHeight = nHeight
     If nHeight > Screen.PrimaryScreen.WorkingArea.Height - nCalletroDortazaPictureHeight Then
       nHeight = Screen.PrimaryScreen.WorkingArea.Height - nCalletroDortazaPictureHeight
     End If
     If nWidth > Screen.PrimaryScreen.WorkingArea.Width - nCalletroDortazaPictureWidth Then
       nWidth = Screen.PrimaryScreen.WorkingArea.Width - nCalletroDortazaPictureWidth
     End If
+    oGraphic.Dispose()
     Return nCurrentTextHeight
   End Function
 
@@ -794,13 +808,13 @@ Public Class frmPrisavik
       SetCloseBitmap(g_oBitMapClose, Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(255, Byte), Integer)), New Point(Me.Width - 25, 3))
       If Not g_bShowLastMessage Then
         SetStopBitmap(g_oBitMapStop, Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(255, Byte), Integer)), New Point(Me.Width - 45, 3))
-      End If
 
-      SetBeforeBitmap(g_oBitMapBefore, Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(255, Byte), Integer)), New Point((Me.Width / 2 - g_oBitMapBefore.Width / 3), 3))
-      SetNextBitmap(g_oBitMapNext, Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(255, Byte), Integer)), New Point((Me.Width / 2 + g_oBitMapNext.Width / 3) - 9, 3))
+        SetBeforeBitmap(g_oBitMapBefore, Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(255, Byte), Integer)), New Point((Me.Width / 2 - g_oBitMapBefore.Width / 3), 3))
+        SetNextBitmap(g_oBitMapNext, Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(255, Byte), Integer)), New Point((Me.Width / 2 + g_oBitMapNext.Width / 3) - 9, 3))
+      End If
       ' Text is redrawn only when the system balloon is off or in last-message mode.
       If Not g_bShowSystemBaloon Or g_bShowLastMessage Then
-        SetImageText(g_sMessage, Me.Width, Me.Height)
+        SetImageText(_sMessage, Me.Width, Me.Height)
       End If
     Catch ex As Exception
       Me.Close()
@@ -838,6 +852,7 @@ Public Class frmPrisavik
 
     Dim c As Color
     Dim sMessagePartSeperator() As String = {"£££"}
+    Dim oGraphic As Graphics = Graphics.FromImage(_oBMPForm)
     sTextMessages = sMessage.Split(sMessagePartSeperator, StringSplitOptions.RemoveEmptyEntries)
 
     fsPainter = FontStyle.Bold
@@ -857,14 +872,14 @@ Public Class frmPrisavik
       nFlag = sMessage.IndexOf("###")
       If nFlag > Nothing Then
         sFirstPart = sMessage.Substring(Nothing, nFlag).Replace("£££", "")
-        sngSizCaption = Graphics.FromImage(_oBMPForm).MeasureString(sFirstPart.Trim, g_oFont, nWidth, g_oStringFormat)
+        sngSizCaption = oGraphic.MeasureString(sFirstPart.Trim, g_oFont, nWidth, g_oStringFormat)
         nCaptionFlag = nCaptionFlag + sngSizCaption.Height + 7
       Else
         ' With no caption, -3 makes Substring(nFlag + 3) start at 0 and take the whole message.
         nFlag = -3
       End If
       sSecondPart = sMessage.Substring(nFlag + 3).Replace("£££", "")
-      sngSizCaption = Graphics.FromImage(_oBMPForm).MeasureString(sSecondPart.Trim, g_oFont, nWidth, g_oStringFormat)
+      sngSizCaption = oGraphic.MeasureString(sSecondPart.Trim, g_oFont, nWidth, g_oStringFormat)
       nCaptionFlag = nCaptionFlag + sngSizCaption.Height + 7
     Else
       nCaptionFlag = 23
@@ -878,7 +893,7 @@ Public Class frmPrisavik
       nSeperatorLen = 3
 
       For i = 0 To nMessageCount
-        sMessage = g_sLastMessage(i)
+        sMessage = GetLastMessage(i)
         nFlag = sMessage.IndexOf("###")
         sCaptionPart = ""
         sMessagePart = ""
@@ -893,10 +908,10 @@ Public Class frmPrisavik
           fs = Nothing
           fs = 2 + g_oFont.Style
           f = New Font(g_oFont.FontFamily, g_oFont.Size, fs)
-          sngSizCaption = Graphics.FromImage(_oBMPForm).MeasureString(sCaptionPart.Trim, g_oFont, nWidth, g_oStringFormat)
+          sngSizCaption = oGraphic.MeasureString(sCaptionPart.Trim, g_oFont, nWidth, g_oStringFormat)
           nCaptionFlag = nCaptionFlag + sngSizCaption.Height + 7
         End If
-        sngSizCaption = Graphics.FromImage(_oBMPForm).MeasureString(sMessagePart.Trim, g_oFont, nWidth, g_oStringFormat)
+        sngSizCaption = oGraphic.MeasureString(sMessagePart.Trim, g_oFont, nWidth, g_oStringFormat)
         nCaptionFlag = nCaptionFlag + sngSizCaption.Height + 17
         nCaptionFlag = nCaptionFlag + 23
         If nMessageCount = i Then
@@ -908,11 +923,21 @@ Public Class frmPrisavik
     fsPainter = FontStyle.Bold Or FontStyle.Underline
     _oAHCaptionFont = New Font("Tahoma", 8, fsPainter)
 
-    _sizAHSize = Graphics.FromImage(_oBMPForm).MeasureString(sCaption.Trim, _oAHCaptionFont, nWidth, g_oStringFormat)
+    _sizAHSize = oGraphic.MeasureString(sCaption.Trim, _oAHCaptionFont, nWidth, g_oStringFormat)
 
     nCaptionFlag = nCaptionFlag + _sizAHSize.Height
 
+    oGraphic.Dispose()
     Return nCaptionFlag
+  End Function
+
+  ''' <summary>
+  ''' Entry i of the last messages as SetGraphAndText joins them: a blank entry 1 is left out, so
+  ''' the parts after entry 0 then come from one entry further on.
+  ''' </summary>
+  Private Function GetLastMessage(ByVal i As Integer) As String
+    If i > 0 AndAlso (g_sLastMessage(1) Is Nothing OrElse g_sLastMessage(1).Trim.Length = 0) Then i = i + 1
+    Return g_sLastMessage(i)
   End Function
 
   ''' <summary>
@@ -938,7 +963,7 @@ Public Class frmPrisavik
       nTop = DrawTextPart(sMessage.Substring(nFlag + 3).Replace("£££", ""), oBrush, nWidth, nTop) + 7
     Else
       For i = 0 To nMessageCount
-        sMessage = g_sLastMessage(i)
+        sMessage = GetLastMessage(i)
         nFlag = sMessage.IndexOf("###")
         If nFlag > Nothing Then
           If sMessage.Substring(0, nFlag).Trim.Length > Nothing Then

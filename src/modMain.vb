@@ -58,12 +58,12 @@ Module modMain
     Public g_sOrderType As String = ""
 
 
-    Private FW As Long
+    Private FW As IntPtr
     Private ClassName As String
-    Private Res As Long
-    Public Declare Function BringWindowToTop Lib "user32" (ByVal hwnd As Long) As Long
-    Public Declare Function GetForegroundWindow Lib "user32" () As Long
-    Public Declare Function GetClassName Lib "user32" Alias "GetClassNameA" (ByVal hwnd As Long, ByVal lpClassName As String, ByVal nMaxCount As Long) As Long
+    Private Res As Integer
+    Public Declare Function BringWindowToTop Lib "user32" (ByVal hwnd As IntPtr) As Integer
+    Public Declare Function GetForegroundWindow Lib "user32" () As IntPtr
+    Public Declare Function GetClassName Lib "user32" Alias "GetClassNameA" (ByVal hwnd As IntPtr, ByVal lpClassName As String, ByVal nMaxCount As Integer) As Integer
 
     ''' <summary>
     ''' Raises whichever window has the foreground at call time, which need not belong to this

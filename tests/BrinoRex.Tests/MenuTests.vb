@@ -81,6 +81,10 @@ Public Class MenuTests
                 Assert.False(oMain.tmrOpenMessage.Enabled)
                 Assert.False(Popup().tmrReadShow.Enabled)
                 Dim oShown As frmPrisavik = Popup()
+                ' A colour change redraws all of them, so the link stays at the bottom.
+                Dim oLink As Point = Field(oShown, "_oPointAHLocation")
+                oShown.ChangeFonColor()
+                Assert.Equal(oLink, Field(oShown, "_oPointAHLocation"))
                 Press(oShown, "Close")
                 Mouse(oShown, "MouseUp", Point.Empty)
                 Assert.False(g_bShowLastMessage)

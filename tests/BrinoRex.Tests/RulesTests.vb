@@ -34,7 +34,7 @@ Public Class RulesTests
     End Sub
 
     ''' <summary>
-    ''' Order "K" reads one of the least-viewed messages of the type, never the first of the seven.
+    ''' Order "K" reads one of the seven least-viewed messages of the type.
     ''' </summary>
     <Fact>
     Public Sub OrderKPicksALeastViewedMessage()
@@ -97,6 +97,20 @@ Public Class RulesTests
                 g_sLastMessage(0) = "Body£££"
                 g_sLastMessage(1) = "Caption###Body£££"
                 Assert.Equal(23 + nBody + 40 + nCaption + 7 + nBody + 7 + nLink, oPopup.GetImageHeight(g_sLastMessage(0) & g_sLastMessage(1), nWidth, 0))
+
+                ' A blank entry 1 is left out of the join, so entries 0 and 2 are measured and drawn.
+                g_sLastMessage(1) = Nothing
+                g_sLastMessage(2) = "Caption###Body£££"
+                oPopup.SetGraphAndText()
+                oLink = Field(oPopup, "_oPointAHLocation")
+                oLinkSize = Field(oPopup, "_sizAHSize")
+                Assert.Equal(oPopup.Height - 1, CInt(oLink.Y + oLinkSize.Height))
+
+                ' Whitespace after the end marker is trimmed off with it.
+                g_bShowLastMessage = False
+                g_sMessage = "Body£££" & Space(4)
+                oPopup.SetGraphAndText()
+                Assert.Equal(oPopup.Height - 1, oPopup.GetImageHeight("Body£££", oPopup.Width - 1, 0))
             End Sub)
     End Sub
 End Class
