@@ -21,54 +21,52 @@ Public Class clsReadData
     ''' </summary>
     Friend Function GetData(Optional ByVal nBeforeNext As Byte = 0) As String
         Dim oCommand As System.Data.OleDb.OleDbCommandBuilder
-        Dim oDr As System.Data.OleDb.OleDbDataReader
-        Dim nMenuIndex As Integer
-        Dim nMod As Object
+        Dim nMessageID As Integer
+        Dim nRowIndex As Integer
         Dim oOleConn As System.Data.OleDb.OleDbDataAdapter
         Dim oDs As DataSet
         Dim oDr1 As DataRow
         Dim oDt As DataTable
         Dim strSQL As String
-        Dim oOk As Boolean
         Try
             strSQL = ""
-            nMenuIndex = 0
-            nMod = 0
+            nMessageID = 0
+            nRowIndex = 0
             ' For type "D" the IDs read lie in 6238..8236. A stored value of 0 or less starts just
             ' before 6238.
             If g_sMessageType = "D" Then
                 If g_nMessageIDD > 0 Then
-                    nMenuIndex = g_nMessageIDD
+                    nMessageID = g_nMessageIDD
                 Else
-                    nMenuIndex = 6237
+                    nMessageID = 6237
                 End If
                 ' Wraps at the end of the range. For example, a stored 8236 becomes 6237, so ID
                 ' 6238 is read next.
-                If nBeforeNext = 0 And nMenuIndex >= 8236 Then
-                    nMenuIndex = 6237
+                If nBeforeNext = 0 And nMessageID >= 8236 Then
+                    nMessageID = 6237
                 ElseIf nBeforeNext = 1 Then
                     ' Stepping back from 6238 or below wraps to 8237, so ID 8236 is read.
-                    If nMenuIndex <= 6238 Then
-                        nMenuIndex = 8237
+                    If nMessageID <= 6238 Then
+                        nMessageID = 8237
                     End If
                 ElseIf nBeforeNext = 2 Then
-                    If nMenuIndex >= 8236 Then
-                        nMenuIndex = 6237
+                    If nMessageID >= 8236 Then
+                        nMessageID = 6237
                     End If
                 End If
             Else
-                nMenuIndex = g_nMessageIDY
+                nMessageID = g_nMessageIDY
                 ' For the other type, 0 means "read the first row of this type by MessageID".
                 ' Stepping back from 1 or below reads ID 6237.
-                If nBeforeNext = 0 And nMenuIndex >= 6237 Then
-                    nMenuIndex = 0
+                If nBeforeNext = 0 And nMessageID >= 6237 Then
+                    nMessageID = 0
                 ElseIf nBeforeNext = 1 Then
-                    If nMenuIndex <= 1 Then
-                        nMenuIndex = 6238
+                    If nMessageID <= 1 Then
+                        nMessageID = 6238
                     End If
                 ElseIf nBeforeNext = 2 Then
-                    If nMenuIndex >= 6237 Then
-                        nMenuIndex = 0
+                    If nMessageID >= 6237 Then
+                        nMessageID = 0
                     End If
                 End If
             End If
@@ -77,21 +75,21 @@ Public Class clsReadData
                     ' Takes the 7 least-viewed rows, tie-broken by the last 8 characters of
                     ' MessageTurkish (Mid from len-7).
                     strSQL = "select top 7 * from tbl_Message Where MessageType=? order by MessageVisible ASC, Mid(MessageTurkish,len(MessageTurkish)-7) ASC"
-                    ' Rand(0, 6) picks one of the 7 rows. If fewer rows come back, Rows(nMod) may
-                    ' throw and the Catch path runs.
-                    nMod = Rand(0, 6)
+                    ' Rand(0, 6) picks one of the 7 rows. If fewer rows come back,
+                    ' Rows(nRowIndex) may throw and the Catch path runs.
+                    nRowIndex = Rand(0, 6)
                 Else
-                    If nMenuIndex = 0 Then
+                    If nMessageID = 0 Then
                         strSQL = "select top 1 * from tbl_Message Where MessageType=? order by  MessageID ASC"
                     Else
                         ' Order is not "K" here, so the row after the last shown ID is read.
-                        strSQL = "select top 1 * from tbl_Message Where MessageID=" & nMenuIndex + 1
+                        strSQL = "select top 1 * from tbl_Message Where MessageID=" & nMessageID + 1
                     End If
                 End If
             ElseIf nBeforeNext = 1 Then
-                strSQL = "select * from tbl_Message Where MessageID=" & nMenuIndex - 1
+                strSQL = "select * from tbl_Message Where MessageID=" & nMessageID - 1
             ElseIf nBeforeNext = 2 Then
-                strSQL = "select * from tbl_Message Where MessageID=" & nMenuIndex + 1
+                strSQL = "select * from tbl_Message Where MessageID=" & nMessageID + 1
             End If
             oOleConn = New System.Data.OleDb.OleDbDataAdapter(strSQL, g_oConn)
             ' OleDb binds parameters by position, not by name, so only queries with a "?" get the
@@ -102,8 +100,8 @@ Public Class clsReadData
             oDs = New DataSet("tbl_Message")
             oOleConn.Fill(oDs, "tbl_Message")
             oDt = oDs.Tables("tbl_Message")
-            ' nMod stays 0 except in order "K". An empty result throws here.
-            oDr1 = oDt.Rows(nMod)
+            ' nRowIndex stays 0 except in order "K". An empty result throws here.
+            oDr1 = oDt.Rows(nRowIndex)
 
             If g_sMessageType = "D" Then
                 ' "|" is turned back into an apostrophe, reversing ClearMessage's mapping of
@@ -115,18 +113,18 @@ Public Class clsReadData
 
             ' The position comes from the row actually read, so in order "K" it jumps to the
             ' random pick.
-            nMenuIndex = oDr1.Item("MessageID")
+            nMessageID = oDr1.Item("MessageID")
             g_sMessageCaption = oDr1.Item("MessageCaption")
 
             If g_sMessageType = "D" Then
                 ' The combo index assumes FillMenuCombo listed this type in MessageID order with
                 ' contiguous IDs. For example, ID 6238 maps to index 0. For the other type, ID 1
                 ' maps to index 0.
-                frmAH.mnuOrder.SelectedIndex = nMenuIndex - 6237 - 1
-                _oRegEdit.WriteRegKeyAndValue("Prisavik", "Param", "", "", "MessageIDD", nMenuIndex, False)
+                frmAH.mnuOrder.SelectedIndex = nMessageID - 6237 - 1
+                _oRegEdit.WriteRegKeyAndValue("Prisavik", "Param", "", "", "MessageIDD", nMessageID, False)
             Else
-                frmAH.mnuOrder.SelectedIndex = nMenuIndex - 1
-                _oRegEdit.WriteRegKeyAndValue("Prisavik", "Param", "", "", "MessageIDY", nMenuIndex, False)
+                frmAH.mnuOrder.SelectedIndex = nMessageID - 1
+                _oRegEdit.WriteRegKeyAndValue("Prisavik", "Param", "", "", "MessageIDY", nMessageID, False)
             End If
 
             ' This view count drives the "K" ordering, so shown rows sink behind less-viewed ones.
@@ -139,9 +137,9 @@ Public Class clsReadData
             oOleConn.Dispose()
             If g_sMessageType = "D" Then
                 ' The in-memory position is updated last, only after the view count was saved.
-                g_nMessageIDD = nMenuIndex
+                g_nMessageIDD = nMessageID
             Else
-                g_nMessageIDY = nMenuIndex
+                g_nMessageIDY = nMessageID
             End If
             _nGetData = 0
         Catch
@@ -203,10 +201,8 @@ Public Class clsReadData
         Dim oDt As DataTable
         Dim oDr1 As DataRow
         Dim sItemName As String
-        Dim sError As String
         nComboIndex = 0
         sItemName = ""
-        sError = ""
         Try 'fill the combo with menu captions 
             oOleConn = New System.Data.OleDb.OleDbDataAdapter("select * from tbl_Message " & _
                 " Where MessageType=? Order By MessageID", g_oConn)
