@@ -49,7 +49,6 @@ Public Class clsGetXmlCheckVers
             End Using
 
             Dim main, secondary, build, revision As Single
-            Dim OldVers As New Generic.Dictionary(Of Single, Single)
             ' Only the last child's numbers are kept; a missing element throws, giving False.
             For Each xNode As XmlNode In oXml.Item("versions")
                 main = Val(xNode.Item("main").InnerXml)
