@@ -502,14 +502,8 @@ Public Class frmPrisavik
   Public Sub SetGraphAndText()
     Dim nWidth As Integer = 333
     Dim nHeight As Integer = 50
-    Dim i As Integer = 0
-    Dim nCalletroDortazaPictureHeight As Integer = 0
-    Dim _nTextHeight As Object
+    Dim nTextHeight As Integer
     Dim sMessage As String
-
-    If g_bShowPicture Then
-      nCalletroDortazaPictureHeight = frmAH.Height
-    End If
 
     ' Last-message mode joins up to three entries with blank lines. Entries 1 and 2 are skipped
     ' when Nothing or blank, and entry 0 is always used.
@@ -527,8 +521,8 @@ Public Class frmPrisavik
       sMessage = g_sMessage
     End If
     _sMessage = sMessage
-    _nTextHeight = GetFitPictureAndText(sMessage, nWidth, nHeight)
-    If _nTextHeight > Screen.PrimaryScreen.WorkingArea.Height + 15 Then
+    nTextHeight = GetFitPictureAndText(sMessage, nWidth, nHeight)
+    If nTextHeight > Screen.PrimaryScreen.WorkingArea.Height + 15 Then
       MsgBox("Seçtiğiniz yazı boyutu ekran sınırlarını aşmaktadır.", MsgBoxStyle.Critical, "Yazı Boyutu")
     End If
     ' The form is one pixel larger than the fitted size and the path starts at (1, 1), so the
@@ -569,12 +563,12 @@ Public Class frmPrisavik
     ' Close sits 25 px and stop 45 px from the right edge. Previous and next sit either side of
     ' the centre, a third of the previous bitmap's width away, with next shifted 9 px left.
     ' Example: a width of 300 and a bitmap width of 60 give x 130 and 161.
-    SetCloseBitmap(g_oBitMapClose, Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(255, Byte), Integer)), New Point(Me.Width - 25, 3))
+    SetCloseBitmap(g_oBitMapClose, Color.FromArgb(255, 0, 255), New Point(Me.Width - 25, 3))
     ' In last-message mode, stop, previous and next are not set here.
     If Not g_bShowLastMessage Then
-      SetStopBitmap(g_oBitMapStop, Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(255, Byte), Integer)), New Point(Me.Width - 45, 3))
-      SetBeforeBitmap(g_oBitMapBefore, Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(255, Byte), Integer)), New Point((Me.Width / 2 - g_oBitMapBefore.Width / 3), 3))
-      SetNextBitmap(g_oBitMapNext, Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(255, Byte), Integer)), New Point((Me.Width / 2 + g_oBitMapBefore.Width / 3) - 9, 3))
+      SetStopBitmap(g_oBitMapStop, Color.FromArgb(255, 0, 255), New Point(Me.Width - 45, 3))
+      SetBeforeBitmap(g_oBitMapBefore, Color.FromArgb(255, 0, 255), New Point((Me.Width / 2 - g_oBitMapBefore.Width / 3), 3))
+      SetNextBitmap(g_oBitMapNext, Color.FromArgb(255, 0, 255), New Point((Me.Width / 2 + g_oBitMapBefore.Width / 3) - 9, 3))
     End If
 
     _oGraphForm.DrawImageUnscaled(_oBMPForm, 0, 0)
@@ -618,7 +612,7 @@ Public Class frmPrisavik
   ''' Grows nWidth and nHeight (ByRef) until the wrapped text fits or both reach the working area
   ''' minus the picture's size, then trims them to the text, and returns the height measured before
   ''' it is capped. "###" ends a caption and "£££" ends a
-  ''' message part. IndexOf(...) &gt; Nothing compares with 0, so a marker at index 0 counts as
+  ''' message part. IndexOf(...) &gt; 0 counts a marker at index 0 as
   ''' absent.
   ''' </summary>
   Private Function GetFitPictureAndText(ByVal sMessage As String, ByRef nWidth As Integer, ByRef nHeight As Integer) As Integer
@@ -628,85 +622,83 @@ Public Class frmPrisavik
     Dim nCurrentTextHeight As Integer
     Dim nPaintedTextHeight As Integer
     Dim nPaintedTextWidth As Integer
-    Dim _sizText, sngSizCaption As SizeF
-    Dim _oAHCaptionFont As Font
+    Dim sizText As SizeF
+    Dim oAHCaptionFont As Font
     Dim sTempMessage As String = sMessage
-    Dim sCaption As Object = g_sMessageCaption
-    Dim _bLtr As Boolean
-    Dim fsPainter As FontStyle = Nothing
-    Dim _nTextPainted As Integer
-    Dim nFlag As Integer
+    Dim sCaption As String = g_sMessageCaption
+    Dim bPaddingAdded As Boolean
+    Dim fsPainter As FontStyle
     Dim nMessagePartCount As Integer
     Dim nCaptionCount As Integer
     Dim oGraphic As Graphics = Graphics.FromImage(_oBMPForm)
 
     fsPainter = FontStyle.Bold
-    _oAHCaptionFont = New Font("Tahoma", 8, fsPainter)
-    _sizAHSize = _oScanBitmap.GetStringLengthInPixel(oGraphic, sCaption, _oAHCaptionFont)
+    oAHCaptionFont = New Font("Tahoma", 8, fsPainter)
+    _sizAHSize = _oScanBitmap.GetStringLengthInPixel(oGraphic, sCaption, oAHCaptionFont)
 
     If Not g_bShowPicture Then
       nCalletroDortazaPictureHeight = 0
       nCalletroDortazaPictureWidth = 0
     End If
 
-    If sMessage.IndexOf("###") > Nothing And sMessage.IndexOf("£££") > Nothing Then
+    If sMessage.IndexOf("###") > 0 And sMessage.IndexOf("£££") > 0 Then
       Dim sCaptionSeperator() As String = {"###"}
       Dim sMessagePartSeperator() As String = {"£££"}
       Dim sMessageParts() As String
 
       sMessageParts = sMessage.Trim.Split(sCaptionSeperator, StringSplitOptions.RemoveEmptyEntries)
-      nMessagePartCount = sMessageParts.Length - 1
+      nCaptionCount = sMessageParts.Length - 1
       sMessageParts = sMessage.Trim.Split(sMessagePartSeperator, StringSplitOptions.RemoveEmptyEntries)
-      nCaptionCount = sMessageParts.Length
+      nMessagePartCount = sMessageParts.Length
 
       i = 0
       ' "###" becomes a blank line and "£££" a line break. Extra "l" lines pad the measured text
       ' by the difference between part and caption counts, or one line break is added when the
       ' counts match. Example: "A###B£££" gives 1 and 1, so one line break is added.
-      sMessage = sMessage.Trim.Replace("###", Chr(10) & Chr(10)).Replace("£££", Chr(10))
-      If Math.Abs(nCaptionCount - nMessagePartCount) > Nothing Then
+      sMessage = sMessage.Trim.Replace("###", vbLf & vbLf).Replace("£££", vbLf)
+      If Math.Abs(nCaptionCount - nMessagePartCount) > 0 Then
         For i = 1 To Math.Abs(nCaptionCount - nMessagePartCount)
-          sMessage = sMessage.Insert(sMessage.Length, Chr(10) & "l")
+          sMessage = sMessage.Insert(sMessage.Length, vbLf & "l")
         Next
       Else
-        sMessage = sMessage.Insert(sMessage.Length, Chr(10))
+        sMessage = sMessage.Insert(sMessage.Length, vbLf)
       End If
 
-    ElseIf sMessage.IndexOf("£££") > Nothing Then
-      sMessage = sMessage.Trim.Substring(0, sMessage.Trim.Length - 3).Replace("£££", "").Replace("###", Chr(10) & Chr(10))
+    ElseIf sMessage.IndexOf("£££") > 0 Then
+      sMessage = sMessage.Trim.Substring(0, sMessage.Trim.Length - 3).Replace("£££", "").Replace("###", vbLf & vbLf)
     Else
-      sMessage = sMessage.Trim.Replace("£££", "").Replace("###", Chr(10) & Chr(10))
+      sMessage = sMessage.Trim.Replace("£££", "").Replace("###", vbLf & vbLf)
     End If
 
-    _bLtr = False
+    bPaddingAdded = False
 
-    _sizText = oGraphic.MeasureString(sMessage, g_oFont)
-    nPaintedTextHeight = _sizText.Height
+    sizText = oGraphic.MeasureString(sMessage, g_oFont)
+    nPaintedTextHeight = sizText.Height
     ' This is the average character width. Example: 600 px over 100 characters gives 6, so each
     ' step widens the box by 12 px.
-    nPaintedTextWidth = CType(_sizText.Width / sMessage.Length, Single)
+    nPaintedTextWidth = sizText.Width / sMessage.Length
 
-    _sizText = oGraphic.MeasureString(sMessage, g_oFont, nWidth, g_oStringFormat)
+    sizText = oGraphic.MeasureString(sMessage, g_oFont, nWidth, g_oStringFormat)
 
     ' Each pass widens the box by two average characters, heightens it by one unwrapped line, and
     ' re-measures the wrapped text at the new width.
-    Do Until nHeight > _sizText.Height Or (Screen.PrimaryScreen.WorkingArea.Height - nCalletroDortazaPictureHeight < nHeight And Screen.PrimaryScreen.WorkingArea.Width - nCalletroDortazaPictureWidth < nWidth)
+    Do Until nHeight > sizText.Height Or (Screen.PrimaryScreen.WorkingArea.Height - nCalletroDortazaPictureHeight < nHeight And Screen.PrimaryScreen.WorkingArea.Width - nCalletroDortazaPictureWidth < nWidth)
       nWidth = nWidth + nPaintedTextWidth * 2
       nHeight = nHeight + nPaintedTextHeight
 
       ' When the height is capped, one padding line is added, and only once.
       If nHeight > Screen.PrimaryScreen.WorkingArea.Height - nCalletroDortazaPictureHeight Then
         nHeight = Screen.PrimaryScreen.WorkingArea.Height - nCalletroDortazaPictureHeight + 1
-        If Not _bLtr Then
-          sMessage = sMessage.Insert(sMessage.Length, Chr(10) & "l")
-          _bLtr = True
+        If Not bPaddingAdded Then
+          sMessage = sMessage.Insert(sMessage.Length, vbLf & "l")
+          bPaddingAdded = True
         End If
       End If
       If nWidth > Screen.PrimaryScreen.WorkingArea.Width - nCalletroDortazaPictureWidth Then
         nWidth = Screen.PrimaryScreen.WorkingArea.Width - nCalletroDortazaPictureWidth + 1
       End If
 
-      _sizText = oGraphic.MeasureString(sMessage, g_oFont, nWidth, g_oStringFormat)
+      sizText = oGraphic.MeasureString(sMessage, g_oFont, nWidth, g_oStringFormat)
 
       If (Screen.PrimaryScreen.WorkingArea.Height - nCalletroDortazaPictureHeight < nHeight) And (Screen.PrimaryScreen.WorkingArea.Width - nCalletroDortazaPictureWidth < nWidth) Then Exit Do
     Loop
@@ -718,11 +710,11 @@ Public Class frmPrisavik
     Else
       ' Shrinks to the measured text: the height gains the author-link height plus 27 px, and the
       ' width gets 13 px of margin.
-      If nHeight > _sizText.Height Then
-        nHeight = _sizText.Height + _sizAHSize.Height + 27
+      If nHeight > sizText.Height Then
+        nHeight = sizText.Height + _sizAHSize.Height + 27
       End If
-      If nWidth > _sizText.Width + 13 Then
-        nWidth = _sizText.Width + 13
+      If nWidth > sizText.Width + 13 Then
+        nWidth = sizText.Width + 13
       End If
     End If
 
@@ -805,12 +797,12 @@ Public Class frmPrisavik
     Try
       _oGraphForm.FillPath(New SolidBrush(Color.FromArgb(g_nRed, g_nGreen, g_nBlue)), _oPathForm)
       frmAH.LoadPictures()
-      SetCloseBitmap(g_oBitMapClose, Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(255, Byte), Integer)), New Point(Me.Width - 25, 3))
+      SetCloseBitmap(g_oBitMapClose, Color.FromArgb(255, 0, 255), New Point(Me.Width - 25, 3))
       If Not g_bShowLastMessage Then
-        SetStopBitmap(g_oBitMapStop, Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(255, Byte), Integer)), New Point(Me.Width - 45, 3))
+        SetStopBitmap(g_oBitMapStop, Color.FromArgb(255, 0, 255), New Point(Me.Width - 45, 3))
 
-        SetBeforeBitmap(g_oBitMapBefore, Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(255, Byte), Integer)), New Point((Me.Width / 2 - g_oBitMapBefore.Width / 3), 3))
-        SetNextBitmap(g_oBitMapNext, Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(255, Byte), Integer)), New Point((Me.Width / 2 + g_oBitMapNext.Width / 3) - 9, 3))
+        SetBeforeBitmap(g_oBitMapBefore, Color.FromArgb(255, 0, 255), New Point((Me.Width / 2 - g_oBitMapBefore.Width / 3), 3))
+        SetNextBitmap(g_oBitMapNext, Color.FromArgb(255, 0, 255), New Point((Me.Width / 2 + g_oBitMapNext.Width / 3) - 9, 3))
       End If
       ' Text is redrawn only when the system balloon is off or in last-message mode.
       If Not g_bShowSystemBaloon Or g_bShowLastMessage Then
@@ -838,29 +830,21 @@ Public Class frmPrisavik
   ''' </summary>
   Public Function GetImageHeight(ByVal sMessage As String, ByVal nWidth As Integer, ByVal nHeight As Integer) As Integer
     Dim sTextMessages() As String
-    Dim _sizText, sngSizCaption As SizeF
-    Dim _oAHCaptionFont As Font
+    Dim sngSizCaption As SizeF
+    Dim oAHCaptionFont As Font
     Dim sCaption As String = "Calletro Hulûsi"
-    Dim fsPainter As FontStyle = Nothing
+    Dim fsPainter As FontStyle
     Dim nMessageCount As Integer
     Dim nTextHeight As Integer
     Dim nFlag As Integer
-    Dim nCaptionFlag As Integer
     Dim sFirstPart As String
     Dim sSecondPart As String
     Dim i As Integer
 
-    Dim c As Color
     Dim sMessagePartSeperator() As String = {"£££"}
     Dim oGraphic As Graphics = Graphics.FromImage(_oBMPForm)
     sTextMessages = sMessage.Split(sMessagePartSeperator, StringSplitOptions.RemoveEmptyEntries)
 
-    fsPainter = FontStyle.Bold
-    _oAHCaptionFont = New Font("Tahoma", 8, fsPainter)
-    nTextHeight = 0
-    nCaptionFlag = 0
-    nMessageCount = 0
-    i = 0
     ' The number of "£££" parts sets how many g_sLastMessage entries are measured, so
     ' g_sLastMessage must hold at least that many.
     nMessageCount = sTextMessages.GetUpperBound(0)
@@ -868,67 +852,57 @@ Public Class frmPrisavik
     ' Measure everything
     '--------------------------------------------
     If Not g_bShowLastMessage Then
-      nCaptionFlag = 23
+      nTextHeight = 23
       nFlag = sMessage.IndexOf("###")
-      If nFlag > Nothing Then
-        sFirstPart = sMessage.Substring(Nothing, nFlag).Replace("£££", "")
+      If nFlag > 0 Then
+        sFirstPart = sMessage.Substring(0, nFlag).Replace("£££", "")
         sngSizCaption = oGraphic.MeasureString(sFirstPart.Trim, g_oFont, nWidth, g_oStringFormat)
-        nCaptionFlag = nCaptionFlag + sngSizCaption.Height + 7
+        nTextHeight = nTextHeight + sngSizCaption.Height + 7
       Else
         ' With no caption, -3 makes Substring(nFlag + 3) start at 0 and take the whole message.
         nFlag = -3
       End If
       sSecondPart = sMessage.Substring(nFlag + 3).Replace("£££", "")
       sngSizCaption = oGraphic.MeasureString(sSecondPart.Trim, g_oFont, nWidth, g_oStringFormat)
-      nCaptionFlag = nCaptionFlag + sngSizCaption.Height + 7
+      nTextHeight = nTextHeight + sngSizCaption.Height + 7
     Else
-      nCaptionFlag = 23
-      Dim nSeperatorLen As Integer
+      nTextHeight = 23
       Dim sCaptionPart As String
       Dim sMessagePart As String
-      Dim bCaptionFlag As Boolean
-      Dim fs As FontStyle
-      Dim f As Font
-
-      nSeperatorLen = 3
 
       For i = 0 To nMessageCount
         sMessage = GetLastMessage(i)
         nFlag = sMessage.IndexOf("###")
         sCaptionPart = ""
         sMessagePart = ""
-        bCaptionFlag = False
-        If nFlag > Nothing Then
+        If nFlag > 0 Then
           sCaptionPart = sMessage.Substring(0, nFlag)
           sMessagePart = sMessage.Substring(nFlag + 3).Replace("£££", "")
         Else
           sMessagePart = sMessage.Replace("£££", "")
         End If
-        If sCaptionPart.Trim.Length > Nothing Then
-          fs = Nothing
-          fs = 2 + g_oFont.Style
-          f = New Font(g_oFont.FontFamily, g_oFont.Size, fs)
+        If sCaptionPart.Trim.Length > 0 Then
           sngSizCaption = oGraphic.MeasureString(sCaptionPart.Trim, g_oFont, nWidth, g_oStringFormat)
-          nCaptionFlag = nCaptionFlag + sngSizCaption.Height + 7
+          nTextHeight = nTextHeight + sngSizCaption.Height + 7
         End If
         sngSizCaption = oGraphic.MeasureString(sMessagePart.Trim, g_oFont, nWidth, g_oStringFormat)
-        nCaptionFlag = nCaptionFlag + sngSizCaption.Height + 17
-        nCaptionFlag = nCaptionFlag + 23
+        nTextHeight = nTextHeight + sngSizCaption.Height + 17
+        nTextHeight = nTextHeight + 23
         If nMessageCount = i Then
-          nCaptionFlag = nCaptionFlag - 23 - 17 + 7
+          nTextHeight = nTextHeight - 23 - 17 + 7
         End If
       Next
     End If
 
     fsPainter = FontStyle.Bold Or FontStyle.Underline
-    _oAHCaptionFont = New Font("Tahoma", 8, fsPainter)
+    oAHCaptionFont = New Font("Tahoma", 8, fsPainter)
 
-    _sizAHSize = oGraphic.MeasureString(sCaption.Trim, _oAHCaptionFont, nWidth, g_oStringFormat)
+    _sizAHSize = oGraphic.MeasureString(sCaption.Trim, oAHCaptionFont, nWidth, g_oStringFormat)
 
-    nCaptionFlag = nCaptionFlag + _sizAHSize.Height
+    nTextHeight = nTextHeight + _sizAHSize.Height
 
     oGraphic.Dispose()
-    Return nCaptionFlag
+    Return nTextHeight
   End Function
 
   ''' <summary>
@@ -955,8 +929,8 @@ Public Class frmPrisavik
 
     If Not g_bShowLastMessage Then
       nFlag = sMessage.IndexOf("###")
-      If nFlag > Nothing Then
-        nTop = DrawTextPart(sMessage.Substring(Nothing, nFlag).Replace("£££", ""), oBrush, nWidth, nTop) + 7
+      If nFlag > 0 Then
+        nTop = DrawTextPart(sMessage.Substring(0, nFlag).Replace("£££", ""), oBrush, nWidth, nTop) + 7
       Else
         nFlag = -3
       End If
@@ -965,8 +939,8 @@ Public Class frmPrisavik
       For i = 0 To nMessageCount
         sMessage = GetLastMessage(i)
         nFlag = sMessage.IndexOf("###")
-        If nFlag > Nothing Then
-          If sMessage.Substring(0, nFlag).Trim.Length > Nothing Then
+        If nFlag > 0 Then
+          If sMessage.Substring(0, nFlag).Trim.Length > 0 Then
             nTop = DrawTextPart(sMessage.Substring(0, nFlag), oBrush, nWidth, nTop) + 7
           End If
         Else
@@ -1023,8 +997,8 @@ Public Class frmPrisavik
   ''' Stops the opener timer before the data is changed.
   ''' </summary>
   Private Sub cmdManuple_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdManuple.Click
-    Dim oPrisavik As New clsReadData
+    Dim oReadData As New clsReadData
     frmAH.tmrOpenMessage.Stop()
-    oPrisavik.ManipulateData()
+    oReadData.ManipulateData()
   End Sub
 End Class
